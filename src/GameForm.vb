@@ -1008,7 +1008,26 @@ Public Class GameForm
         mnuViewResetSize.Enabled = (WindowState = FormWindowState.Normal)
         mnuView2x.Enabled = (WindowState = FormWindowState.Normal)
 
+        Resized = True
         UpdateSize()
+    End Sub
+
+    'Fit the window to the display times the zoom; a resize by hand or by the window state is only repainted
+    Private Sub UpdateSize()
+        Dim FitWindow As Boolean = Not Resized
+        Resized = False
+        If Buffer Is Nothing Then Exit Sub 'Resize fires before the buffer exists
+
+        If HideSideBar Then
+            DisplaySize = New Size(Video.Bitmap.Width * XScale, Video.Bitmap.Height * YScale)
+        Else
+            DisplaySize = Buffer.Size
+        End If
+
+        If FitWindow AndAlso WindowState = FormWindowState.Normal Then
+            Me.ClientSize = New Size(DisplaySize.Width * XZoom, DisplaySize.Height * YZoom)
+        End If
+        Me.Invalidate()
     End Sub
 
 #End Region

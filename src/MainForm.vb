@@ -1,0 +1,65 @@
+Public Class MainForm
+    Public ActiveEnvironment As Roton.Environment 'Environment of the game window that has focus
+
+#Region "File Menu"
+    Private Sub mnuFileOpen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFileOpen.Click
+        Dim OpenDialog As New OpenFileDialog
+        With OpenDialog
+            .Filter = "ZZT worlds|*.zzt"
+
+            If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                OpenWorld(.FileName)
+            End If
+        End With
+        OpenDialog.Dispose()
+    End Sub
+
+    'Open a world file in a new game window
+    Public Function OpenWorld(ByVal FileName As String) As GameForm
+        Dim Game As New GameForm(New Roton.Environment(IO.File.ReadAllBytes(FileName)), My.Resources.Font)
+        Game.MdiParent = Me
+        Game.Show()
+        Return Game
+    End Function
+#End Region
+
+#Region "Demo Menu"
+    Private Function ActiveGame() As GameForm
+        Return TryCast(Me.ActiveMdiChild, GameForm)
+    End Function
+
+    Private Sub mnuDemoRecord_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDemoRecord.Click
+        If Not ActiveGame() Is Nothing Then ActiveGame.RecordDemo()
+    End Sub
+
+    Private Sub mnuDemoStop_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDemoStop.Click
+        If Not ActiveGame() Is Nothing Then ActiveGame.StopDemo()
+    End Sub
+
+    Private Sub mnuDemoSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDemoSave.Click
+        If ActiveGame() Is Nothing Then Exit Sub
+        Dim SaveDialog As New SaveFileDialog
+        With SaveDialog
+            .Filter = "Demos|*.dem"
+
+            If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                IO.File.WriteAllBytes(.FileName, ActiveGame.ExportDemo())
+            End If
+        End With
+        SaveDialog.Dispose()
+    End Sub
+
+    Private Sub mnuDemoPlay_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDemoPlay.Click
+        If ActiveGame() Is Nothing Then Exit Sub
+        Dim OpenDialog As New OpenFileDialog
+        With OpenDialog
+            .Filter = "Demos|*.dem"
+
+            If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                ActiveGame.PlayDemo(New IO.MemoryStream(IO.File.ReadAllBytes(.FileName)))
+            End If
+        End With
+        OpenDialog.Dispose()
+    End Sub
+#End Region
+End Class
