@@ -1,7 +1,16 @@
 'Stand-in for the Roton engine's inputs: the engine reads one key a cycle from any of them.
 
 Public MustInherit Class Input
-    Public Overridable Property Cheat As String = ""
+    Private CheatText As String = ""
+
+    Public Overridable Property Cheat As String
+        Get
+            Return CheatText
+        End Get
+        Set(ByVal Value As String)
+            CheatText = Value
+        End Set
+    End Property
 
     'The key pressed since the last read, or Keys.None
     Public MustOverride Function ReadKey() As Keys
