@@ -19,6 +19,12 @@ Public Class MainForm
         Dim Game As New GameForm(New Roton.Environment(IO.File.ReadAllBytes(FileName)), My.Resources.Font)
         Game.MdiParent = Me
         Game.Show()
+
+        'Mono lays out a child that maximized itself while being shown only once its state is set again
+        If Game.WindowState = FormWindowState.Maximized Then
+            Game.WindowState = FormWindowState.Normal
+            Game.WindowState = FormWindowState.Maximized
+        End If
         Return Game
     End Function
 #End Region

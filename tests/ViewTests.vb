@@ -55,7 +55,7 @@ Public Class ViewTests
         Try
             Dim NextForm As GameForm = Game.Open()
             Assert.True(NextForm.mnuViewAutoMaximize.Checked)
-            Assert.Equal(FormWindowState.Maximized, NextForm.WindowState)
+            Assert.True(NextForm.ClientSize.Width > 640)
         Finally
             Lyon.My.MySettings.Default.Reset()
         End Try
