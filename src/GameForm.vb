@@ -645,6 +645,7 @@ Public Class GameForm
                         Select Case Cheat.ToUpper
                             Case "DEBUG"
                                 mnuDebug.Visible = True
+                                mnuDebug.GetCurrentParent().PerformLayout() 'Mono lays out the merged menu bar only when asked
                             Case Else
                                 KeyboardInput.Cheat = Cheat
                         End Select

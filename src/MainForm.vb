@@ -1,6 +1,11 @@
 Public Class MainForm
     Public ActiveEnvironment As Roton.Environment 'Environment of the game window that has focus
 
+    'Menu mnemonics take Alt, as on Windows: under Mono a letter typed into a game would open a menu
+    Protected Overrides Function ProcessMnemonic(ByVal charCode As Char) As Boolean
+        Return Control.ModifierKeys = Keys.Alt AndAlso MyBase.ProcessMnemonic(charCode)
+    End Function
+
 #Region "File Menu"
     Private Sub mnuFileOpen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFileOpen.Click
         Dim OpenDialog As New OpenFileDialog

@@ -74,6 +74,7 @@ Public Class EventTests
         Game.Cycle(Form)
         Game.Type(Form, "debug" & ChrW(13))
         Assert.True(Form.mnuDebug.Available)
+        Assert.True(Form.mnuDebug.Bounds.X > 0) 'Laid out in the menu bar
     End Sub
 
     <Fact>
