@@ -58,7 +58,9 @@ Public Class EventTests
         Dim Form As GameForm = Play()
         Game.Press(Form, Keys.OemQuestion, "?"c)
         Game.Cycle(Form)
-        Game.Type(Form, "-X" & ChrW(27))
+        Game.Type(Form, "-XXXXXXXXXXXXX")
+        Assert.Contains(" -XXXXXXXXXX_ ", Game.Sidebar(Form, 3)) 'Eleven characters at most
+        Game.Type(Form, ChrW(27))
         Game.Cycle(Form)
         Assert.DoesNotContain("-X", Game.Sidebar(Form, 3))
         Game.Press(Form, Keys.OemQuestion, "?"c)

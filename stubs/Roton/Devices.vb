@@ -3,7 +3,7 @@
 Imports System.Drawing.Drawing2D
 
 Public Class AudioDirectX9
-    Public SoundEffects As New Dictionary(Of Integer, IO.Stream)
+    Private SoundEffects As New Dictionary(Of Integer, IO.Stream)
     Public Played As New List(Of Byte()) 'What the engine asked to play
 
     Public Sub New(ByVal Owner As Form)

@@ -1,14 +1,16 @@
 'Stand-in for the Roton engine's inputs: the engine reads one key a cycle from any of them.
 
 Public MustInherit Class Input
+    Protected Keyboard As Input 'The input this one wraps, which holds the cheat text
     Private CheatText As String = ""
 
-    Public Overridable Property Cheat As String
+    Public Property Cheat As String
         Get
+            If Keyboard IsNot Nothing Then Return Keyboard.Cheat
             Return CheatText
         End Get
         Set(ByVal Value As String)
-            CheatText = Value
+            If Keyboard IsNot Nothing Then Keyboard.Cheat = Value Else CheatText = Value
         End Set
     End Property
 
@@ -40,25 +42,15 @@ End Class
 Public Class DemoRecorder
     Inherits Input
 
-    Private Source As Input
     Private Target As IO.Stream
 
     Public Sub New(ByVal Source As Input, ByVal Target As IO.Stream)
-        Me.Source = Source
+        Keyboard = Source
         Me.Target = Target
     End Sub
 
-    Public Overrides Property Cheat As String
-        Get
-            Return Source.Cheat
-        End Get
-        Set(ByVal Value As String)
-            Source.Cheat = Value
-        End Set
-    End Property
-
     Public Overrides Function ReadKey() As Keys
-        ReadKey = Source.ReadKey()
+        ReadKey = Keyboard.ReadKey()
         If Target IsNot Nothing Then Target.WriteByte(CByte(ReadKey))
     End Function
 
@@ -73,25 +65,15 @@ Public Class DemoInput
     Inherits Input
 
     Private Source As IO.Stream
-    Private Fallback As Input
 
     Public Sub New(ByVal Source As IO.Stream, ByVal Fallback As Input)
         Me.Source = Source
-        Me.Fallback = Fallback
+        Keyboard = Fallback
     End Sub
-
-    Public Overrides Property Cheat As String
-        Get
-            Return Fallback.Cheat
-        End Get
-        Set(ByVal Value As String)
-            Fallback.Cheat = Value
-        End Set
-    End Property
 
     Public Overrides Function ReadKey() As Keys
         Dim Key As Integer = Source.ReadByte()
-        If Key < 0 Then Return Fallback.ReadKey()
+        If Key < 0 Then Return Keyboard.ReadKey()
         Return CType(Key, Keys)
     End Function
 End Class
