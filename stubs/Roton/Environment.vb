@@ -273,6 +273,7 @@ Public Class Environment
 
     Public Sub EditorSetBoard(ByVal Index As Integer)
         BoardIndex = Index
+        Clock.Restart()
         RaiseEvent BoardChanged(CurrentBoard)
     End Sub
 End Class
