@@ -1,14 +1,7 @@
 Public Class EventTests
-    Private Function Play() As GameForm
-        Dim Form As GameForm = Game.Open()
-        Game.Press(Form, Keys.P)
-        Game.Cycle(Form)
-        Return Form
-    End Function
-
     <Fact>
     Public Sub QuitGameAsksAndYReturnsToTitleScreen()
-        Dim Form As GameForm = Play()
+        Dim Form As GameForm = Game.Play()
         For Each Answer As Keys In {Keys.N, Keys.Escape}
             Game.Press(Form, Keys.Q)
             Game.Cycle(Form)
@@ -30,7 +23,7 @@ Public Class EventTests
 
     <Fact>
     Public Sub QuitGameWithNoHealthEndsAtOnce()
-        Dim Form As GameForm = Play()
+        Dim Form As GameForm = Game.Play()
         Form.Environment.World.Health = 0
         Game.Press(Form, Keys.Q)
         Game.Cycle(Form)
@@ -55,7 +48,7 @@ Public Class EventTests
 
     <Fact>
     Public Sub CheatLineSetsFlagsAndDebugShowsMenu()
-        Dim Form As GameForm = Play()
+        Dim Form As GameForm = Game.Play()
         Game.Press(Form, Keys.OemQuestion, "?"c)
         Game.Cycle(Form)
         Game.Type(Form, "-XXXXXXXXXXXXX")
@@ -81,7 +74,7 @@ Public Class EventTests
 
     <Fact>
     Public Sub FlagKeyTogglesFlag()
-        Dim Form As GameForm = Play()
+        Dim Form As GameForm = Game.Play()
         Game.Press(Form, Keys.I)
         Game.Cycle(Form)
         Assert.True(Form.Environment.FindFlag("I"))
@@ -97,7 +90,7 @@ Public Class EventTests
 
     <Fact>
     Public Sub DebugBoardsWarp()
-        Dim Form As GameForm = Play()
+        Dim Form As GameForm = Game.Play()
         Assert.Equal({"0: Title screen", "1: First room", "2: Timed room", "3: Broken room"},
                      Form.mnuDebugBoards.DropDownItems.Cast(Of ToolStripItem).Select(Function(Item) Item.Text))
         Form.mnuDebugBoards.DropDownItems(2).PerformClick()
@@ -126,7 +119,7 @@ Public Class EventTests
 
     <Fact>
     Public Sub SidebarShowsPauseQuietTorchAndTime()
-        Dim Form As GameForm = Play()
+        Dim Form As GameForm = Game.Play()
         Game.Press(Form, Keys.P)
         Game.Cycle(Form)
         Assert.Contains("Pausing...", Game.Sidebar(Form, 4))
@@ -156,7 +149,7 @@ Public Class EventTests
 
     <Fact>
     Public Sub HelpShowsHelpText()
-        Dim Form As GameForm = Play()
+        Dim Form As GameForm = Game.Play()
         Game.Press(Form, Keys.H)
         Game.Cycle(Form)
         Assert.Contains("Playing a world", Game.Sidebar(Form, 3, "Video"))
@@ -167,7 +160,7 @@ Public Class EventTests
 
     <Fact>
     Public Sub EngineErrorShowsErrorBoxAndStops()
-        Dim Form As GameForm = Play()
+        Dim Form As GameForm = Game.Play()
         Form.mnuDebugBoards.DropDownItems(3).PerformClick()
         Game.Answer(Sub(Box) Box.DialogResult = DialogResult.Yes)
         Game.Cycle(Form)

@@ -21,6 +21,14 @@ Public Module Game
         Return Form
     End Function
 
+    'Opens the world and plays it from the title screen
+    Public Function Play() As GameForm
+        Dim Form As GameForm = Open()
+        Press(Form, Keys.P)
+        Cycle(Form)
+        Return Form
+    End Function
+
     Public Function Member(ByVal Target As Object, ByVal Name As String) As Object
         Return Target.GetType().GetField(Name, Hidden).GetValue(Target)
     End Function

@@ -34,9 +34,7 @@ Public Class ViewTests
 
     <Fact>
     Public Sub BrightModeShowsBrightBackground()
-        Dim Form As GameForm = Game.Open()
-        Game.Press(Form, Keys.P)
-        Game.Cycle(Form)
+        Dim Form As GameForm = Game.Play()
         Dim Video As Roton.VideoGDI = CType(Game.Member(Form, "Video"), Roton.VideoGDI)
         Assert.Equal(&HFF0000AA, Video.Bitmap.GetPixel(9 * 8, 10 * 14).ToArgb) 'Water, colour 9Fh
         Form.mnuViewBright.PerformClick()
