@@ -707,14 +707,14 @@ Public Class GameForm
 
 #Region "Rendering"
     Private Sub UpdateCamera()
-        Dim RightBound As Integer = XCamera + CameraBoundWidth
-        Dim BottomBound As Integer = YCamera + CameraBoundHeight
-        Dim LeftBound As Integer = XCamera + Video.ViewWidth - CameraBoundWidth - 1
-        Dim TopBound As Integer = YCamera + Video.ViewHeight - CameraBoundHeight - 1
-        If Environment.PlayerX < RightBound Then XCamera = Environment.PlayerX - CameraBoundWidth
-        If Environment.PlayerX > LeftBound Then XCamera = Environment.PlayerX - Video.ViewWidth + CameraBoundWidth + 1
-        If Environment.PlayerY < BottomBound Then YCamera = Environment.PlayerY - CameraBoundHeight
-        If Environment.PlayerY > TopBound Then YCamera = Environment.PlayerY - Video.ViewHeight + CameraBoundHeight + 1
+        Dim LeftBound As Integer = XCamera + CameraBoundWidth
+        Dim TopBound As Integer = YCamera + CameraBoundHeight
+        Dim RightBound As Integer = XCamera + Video.ViewWidth - CameraBoundWidth - 1
+        Dim BottomBound As Integer = YCamera + Video.ViewHeight - CameraBoundHeight - 1
+        If Environment.PlayerX < LeftBound Then XCamera = Environment.PlayerX - CameraBoundWidth
+        If Environment.PlayerX > RightBound Then XCamera = Environment.PlayerX - Video.ViewWidth + CameraBoundWidth + 1
+        If Environment.PlayerY < TopBound Then YCamera = Environment.PlayerY - CameraBoundHeight
+        If Environment.PlayerY > BottomBound Then YCamera = Environment.PlayerY - Video.ViewHeight + CameraBoundHeight + 1
         Video.SetCamera(XCamera, YCamera)
     End Sub
 
