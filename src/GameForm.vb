@@ -193,19 +193,19 @@ Public Class GameForm
         AddHandler Environment.SetGameSpeed, AddressOf ShowGameSpeed
     End Sub
 
-    Private Sub InitD3D(ByVal IsFullScreen As Boolean)
+    Private Sub InitDirectDraw(ByVal IsFullScreen As Boolean)
         'Initialize the renderer
         EnableDD = True
         If Not DDraw Is Nothing Then DDraw = Nothing
         DDraw = New DirectDrawEngine(Me, False)
     End Sub
 
-    Private Sub UnInitD3D()
+    Private Sub UnInitDirectDraw()
         DDraw = Nothing
         EnableDD = False
     End Sub
 
-    Private Sub UpdateD3D()
+    Private Sub UpdateDisplay()
         'Get bitmap to be drawn
         Dim RenderBitmap As Bitmap
 
@@ -290,7 +290,7 @@ Public Class GameForm
         End If
     End Sub
 
-    Private Sub ResizeD3D()
+    Private Sub ResizeDisplay()
         If DDraw Is Nothing Then
             Dim Graphics As Graphics = Graphics.FromHwnd(Me.Handle)
             Graphics.FillRectangle(Brushes.Black, Me.ClientRectangle)
@@ -302,9 +302,9 @@ Public Class GameForm
 
     Private Sub SwitchDD()
         If mnuViewDirectDraw.Checked Then
-            InitD3D(False)
+            InitDirectDraw(False)
         Else
-            UnInitD3D()
+            UnInitDirectDraw()
         End If
     End Sub
 
@@ -511,7 +511,7 @@ Public Class GameForm
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(e)
 
-        UpdateD3D()
+        UpdateDisplay()
     End Sub
 
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -592,7 +592,7 @@ Public Class GameForm
 
     Private Sub GameForm_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
         MainForm.ActiveEnvironment = Environment
-        ResizeD3D()
+        ResizeDisplay()
     End Sub
 
     Private Sub GameForm_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
