@@ -250,12 +250,10 @@ Public Class GameForm
             End If
 
             'Get position of video and blackout width and height
-            Dim PosX As Integer = CInt(Me.ClientSize.Width - RenderWidth) \ 2
-            Dim PosY As Integer = CInt(Me.ClientSize.Height - RenderHeight) \ 2
+            Dim PosX As Integer = (Me.ClientSize.Width - RenderWidth) \ 2
+            Dim PosY As Integer = (Me.ClientSize.Height - RenderHeight) \ 2
             Dim EmptyW As Integer = Me.ClientRectangle.Width - (PosX + RenderWidth)
             Dim EmptyH As Integer = Me.ClientRectangle.Height - (PosY + RenderHeight)
-
-            Dim VertEnd As Integer = PosY
 
             'Open graphics device for blacking out regions
             Dim Graphics As Graphics = Graphics.FromHwnd(Me.Handle)
@@ -263,16 +261,16 @@ Public Class GameForm
             Graphics.InterpolationMode = InterpolationMode.NearestNeighbor
 
             'Draw top black bar
-            Graphics.FillRectangle(Brushes.Black, New Rectangle(0, 0, Me.ClientSize.Width, VertEnd))
+            Graphics.FillRectangle(Brushes.Black, New Rectangle(0, 0, Me.ClientSize.Width, PosY))
 
             'Draw left black bar
-            Graphics.FillRectangle(Brushes.Black, New Rectangle(0, VertEnd, PosX, RenderHeight))
+            Graphics.FillRectangle(Brushes.Black, New Rectangle(0, PosY, PosX, RenderHeight))
 
             'Draw right black bar
-            Graphics.FillRectangle(Brushes.Black, New Rectangle(PosX + RenderWidth, VertEnd, EmptyW, RenderHeight))
+            Graphics.FillRectangle(Brushes.Black, New Rectangle(PosX + RenderWidth, PosY, EmptyW, RenderHeight))
 
             'Draw bottom black bar
-            Graphics.FillRectangle(Brushes.Black, New Rectangle(0, VertEnd + RenderHeight, Me.ClientSize.Width, EmptyH))
+            Graphics.FillRectangle(Brushes.Black, New Rectangle(0, PosY + RenderHeight, Me.ClientSize.Width, EmptyH))
 
             'Draw with GDI
             If DDraw Is Nothing Then
